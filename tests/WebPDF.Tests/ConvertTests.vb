@@ -1,0 +1,135 @@
+Imports System.IO
+Imports System.IO.Compression
+
+Public Class ConvertTests
+    Inherits TestBase
+
+    <Fact>
+    Public Sub Images_Of_Every_Kind_Give_One_Page_Each()
+        Dim files() As String = {Make_Image("a.jpg", 40, 30), Make_Image("b.png", 50, 30), Make_Image("c.gif", 60, 30),
+                                 Make_Image("d.bmp", 70, 30), Make_Image("e.webp", 80, 30)}
+        Run_UI(Sub()
+                   Convert_Image_FilePath_List = files
+                   Output_pdf_Path = FilePath_Combine("a.pdf")
+                   Forms.frmPDFConvert.ShowDialog()
+               End Sub)
+        Assert.Equal(5, Convert_Image_to_PDF_ret)
+        Dim pages = Pdf_Pages(Path.Combine(Out_Dir, "a.pdf"))
+        Assert.Equal({30, 37.5, 45, 52.5, 60}, pages.Select(Function(p) CDbl(p.Width)))
+    End Sub
+
+    <Fact>
+    Public Sub A_Zip_Gives_A_Page_For_Each_Image_In_It()
+        Dim zip As String = Path.Combine(Work_Dir, "book.zip")
+        Using archive As ZipArchive = ZipFile.Open(zip, ZipArchiveMode.Create)
+            archive.CreateEntryFromFile(Make_Image("1.jpg", 40, 30), "1.jpg")
+            archive.CreateEntryFromFile(Make_Image("2.webp", 80, 30), "2.webp")
+            archive.CreateEntry("notes.txt")
+        End Using
+        Run_UI(Sub()
+                   Convert_Image_FilePath_List = {zip}
+                   Output_pdf_Path = FilePath_Combine("book.pdf")
+                   Forms.frmPDFConvert.ShowDialog()
+               End Sub)
+        Assert.Equal(2, Pdf_Pages(Path.Combine(Out_Dir, "book.pdf")).Count)
+    End Sub
+
+    <Fact>
+    Public Sub Files_On_The_Command_Line_Convert_At_Start()
+        Dim files() As String = {Make_Image("scan.jpg", 40, 30), Make_Image("next.png", 50, 30)}
+        Run_UI(Sub()
+                   Forms.frmMain.CommandLine_Files = files
+                   Forms.frmMain.Show()
+                   Forms.frmMain.Close()
+               End Sub)
+        Assert.Equal(2, Pdf_Pages(Path.Combine(Out_Dir, "scan.pdf")).Count)
+        Assert.Equal("処理完了", Answered.First)
+    End Sub
+End Class
+
+Public Class OverwriteTests
+    Inherits TestBase
+
+    Private Function Convert(ByVal times As Integer) As String()
+        Dim jpg As String = Make_Image("page.jpg", 40, 30)
+        Run_UI(Sub()
+                   For i As Integer = 1 To times
+                       Convert_Image_FilePath_List = {jpg}
+                       Output_pdf_Path = FilePath_Combine("page.pdf")
+                       Forms.frmPDFConvert.ShowDialog()
+                   Next
+               End Sub)
+        Return IO.Directory.GetFiles(Out_Dir).Select(Function(f) IO.Path.GetFileName(f)).OrderBy(Function(f) f).ToArray
+    End Function
+
+    <Fact>
+    Public Sub Numbered_Mode_Writes_Name_0()
+        Output_Overwrite_Save_Flg = 2
+        Assert.Equal({"page.pdf", "page[0].pdf"}, Convert(2))
+    End Sub
+
+    <Fact>
+    Public Sub Overwrite_Mode_Keeps_One_File()
+        Output_Overwrite_Save_Flg = 1
+        Assert.Equal({"page.pdf"}, Convert(2))
+        Assert.Empty(Answered)
+    End Sub
+
+    <Fact>
+    Public Sub Ask_Mode_Overwrites_On_Yes_And_Numbers_On_No()
+        Output_Overwrite_Save_Flg = 0
+        Answers("上書きの確認") = DialogResult.Yes
+        Assert.Equal({"page.pdf"}, Convert(2))
+        Answers("上書きの確認") = DialogResult.No
+        Assert.Equal({"page.pdf", "page[0].pdf"}, Convert(1))
+    End Sub
+End Class
+
+Public Class BatchListTests
+    Inherits TestBase
+
+    <Fact>
+    Public Sub The_List_Is_Saved_And_Loaded_Back()
+        Dim folder As String = IO.Path.GetDirectoryName(Make_Image("a.jpg", 40, 30, IO.Path.Combine(Work_Dir, "trip")))
+        Dim zip As String = IO.Path.Combine(Work_Dir, "book.zip")
+        IO.Compression.ZipFile.Open(zip, IO.Compression.ZipArchiveMode.Create).Dispose()
+        Dim loaded As New List(Of String)
+        Run_UI(Sub()
+                   With Forms.frmListUpDlg
+                       .Show()
+                       .ListBox1.Items.AddRange({folder, zip, IO.Path.Combine(Work_Dir, "gone")})
+                       .Button9.PerformClick()
+                       .Close()
+                   End With
+                   Forms.frmListUpDlg.Show()
+                   loaded.AddRange(Forms.frmListUpDlg.ListBox1.Items.Cast(Of String))
+                   Forms.frmListUpDlg.Close()
+               End Sub)
+        Assert.Equal({folder, zip}, loaded)
+        Assert.Equal(folder & "$$$" & zip & "$$$" & IO.Path.Combine(Work_Dir, "gone") & "$$$",
+                     IO.File.ReadAllText(IO.Path.Combine(modINI関係.App_Path, "PDFConvert_DirList.txt")))
+    End Sub
+
+    <Fact>
+    Public Sub A_Batch_Converts_Each_Entry_And_Keeps_The_Failed_Ones()
+        Dim trip As String = IO.Path.GetDirectoryName(Make_Image("a.jpg", 40, 30, IO.Path.Combine(Work_Dir, "trip")))
+        Make_Image("b.png", 40, 30, trip)
+        Dim party As String = IO.Path.GetDirectoryName(Make_Image("c.jpg", 40, 30, IO.Path.Combine(Work_Dir, "party")))
+        Dim empty As String = IO.Directory.CreateDirectory(IO.Path.Combine(Work_Dir, "empty")).FullName
+        Answers("開始の確認") = DialogResult.Yes
+        Dim left As New List(Of String)
+        Run_UI(Sub()
+                   With Forms.frmListUpDlg
+                       .Show()
+                       .ListBox1.Items.AddRange({trip, empty, party})
+                       .Button3.PerformClick()
+                       left.AddRange(.ListBox1.Items.Cast(Of String))
+                       .Close()
+                   End With
+               End Sub)
+        Assert.Equal({empty}, left)
+        Assert.Equal(2, Pdf_Pages(IO.Path.Combine(Out_Dir, "trip.pdf")).Count)
+        Assert.Single(Pdf_Pages(IO.Path.Combine(Out_Dir, "party.pdf")))
+        Assert.Equal("処理終了", Answered.Last)
+    End Sub
+End Class
