@@ -5,11 +5,39 @@ Public Class frmMain
     ''' </summary>
     Friend CommandLine_Files As String() = My.Application.CommandLineArgs.ToArray
 
+    ''' <summary>
+    ''' True until Load has put every setting into its control, so the change events that the
+    ''' controls raise meanwhile do not write half-filled values into the settings.
+    ''' </summary>
+    Private Setting_Load_Flg As Boolean = True
+
     Private Sub frmMain_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Me.Text = Application.ProductName + " " + My.Application.Info.Version.ToString
         Me.Icon = My.Resources._2012_10_30_05_convert
 
         INI_Save_Load(False)
+
+        ' Out-of-range values from the INI file fall back to the defaults of Setting_Syokika.
+        Value_Overflow_Range_Check_Set(Convert_Jpeg_Quality, nudJpegQuality, 85)
+        cmbSortOrder.SelectedIndex = If(Output_Sort_Flg < cmbSortOrder.Items.Count, Output_Sort_Flg, 0)
+        txtOutputFolder.Text = Output_pdf_Directory
+        cmbOverwrite.SelectedIndex = If(Output_Overwrite_Save_Flg < cmbOverwrite.Items.Count, Output_Overwrite_Save_Flg, 0)
+        cmbPDFVersion.SelectedIndex = If(PDF_Output_Version_Flg < cmbPDFVersion.Items.Count, PDF_Output_Version_Flg, 2)
+        chkImageMaxSize.Checked = PDF_Image_Max_Size_Flg <> 0
+        Value_Overflow_Range_Check_Set(PDF_Image_Max_Size, nudImageMaxSize, 480)
+        chkChopA4.Checked = Image_chop_To_A4_Rate_Flg <> 0
+        Value_Overflow_Range_Check_Set(Image_chop_To_A4_Rate_num, nudChopA4Rate, 178)
+        chkBlankOut.Checked = chkBlankOut_Flg <> 0
+        chkExifOrientation.Checked = ExifOrientation_Flg <> 0
+        Value_Overflow_Range_Check_Set(Defalt_Browser_Width, nudBrowserWidth, CInt(Screen.PrimaryScreen.WorkingArea.Width * 0.8))
+        chkMinCapture.Checked = MinCapture_SizeFlg <> 0
+        Value_Overflow_Range_Check_Set(MinCapture_Width, nudMinCaptureWidth, 1024)
+        Value_Overflow_Range_Check_Set(MinCapture_Height, nudMinCaptureHeight, 768)
+        Value_Overflow_Range_Check_Set(MaxCapture_Width, nudMaxCaptureWidth, 4096)
+        chkMaxCaptureHeight.Checked = MaxCapture_HSizeFlg <> 0
+        Value_Overflow_Range_Check_Set(MaxCapture_Height, nudMaxCaptureHeight, 10000)
+        chkDeleteCache.Checked = Delete_Chashe_Flg <> 0
+        Setting_Load_Flg = False
 
         Webp_dll_x64_flg = Environment.Is64BitProcess
         SendTo_Check(0)
@@ -33,6 +61,47 @@ Public Class frmMain
         frmPDFConvert_NoMsg_Flg = False
         PDF_Folder_List_Count_Str = ""
         frmPDFConvert.ShowDialog()
+    End Sub
+
+    ''' <summary>
+    ''' Any change writes every control back into its setting, so the next conversion uses it and
+    ''' FormClosing saves it.
+    ''' </summary>
+    Private Sub Setting_Changed(sender As Object, e As EventArgs) Handles nudJpegQuality.ValueChanged, cmbSortOrder.SelectedIndexChanged,
+            cmbOverwrite.SelectedIndexChanged, cmbPDFVersion.SelectedIndexChanged, chkImageMaxSize.CheckedChanged, nudImageMaxSize.ValueChanged,
+            chkChopA4.CheckedChanged, nudChopA4Rate.ValueChanged, chkBlankOut.CheckedChanged, chkExifOrientation.CheckedChanged,
+            nudBrowserWidth.ValueChanged, chkMinCapture.CheckedChanged, nudMinCaptureWidth.ValueChanged, nudMinCaptureHeight.ValueChanged,
+            nudMaxCaptureWidth.ValueChanged, chkMaxCaptureHeight.CheckedChanged, nudMaxCaptureHeight.ValueChanged, chkDeleteCache.CheckedChanged
+        If Setting_Load_Flg Then Exit Sub
+        Convert_Jpeg_Quality = nudJpegQuality.Value
+        Output_Sort_Flg = cmbSortOrder.SelectedIndex
+        Output_Overwrite_Save_Flg = cmbOverwrite.SelectedIndex
+        PDF_Output_Version_Flg = cmbPDFVersion.SelectedIndex
+        PDF_Image_Max_Size_Flg = If(chkImageMaxSize.Checked, 1, 0)
+        PDF_Image_Max_Size = nudImageMaxSize.Value
+        Image_chop_To_A4_Rate_Flg = If(chkChopA4.Checked, 1, 0)
+        Image_chop_To_A4_Rate_num = nudChopA4Rate.Value
+        chkBlankOut_Flg = If(chkBlankOut.Checked, 1, 0)
+        ExifOrientation_Flg = If(chkExifOrientation.Checked, 1, 0)
+        Defalt_Browser_Width = nudBrowserWidth.Value
+        MinCapture_SizeFlg = If(chkMinCapture.Checked, 1, 0)
+        MinCapture_Width = nudMinCaptureWidth.Value
+        MinCapture_Height = nudMinCaptureHeight.Value
+        MaxCapture_Width = nudMaxCaptureWidth.Value
+        MaxCapture_HSizeFlg = If(chkMaxCaptureHeight.Checked, 1, 0)
+        MaxCapture_Height = nudMaxCaptureHeight.Value
+        Delete_Chashe_Flg = If(chkDeleteCache.Checked, 1, 0)
+    End Sub
+
+    Private Sub Button5_Click(sender As Object, e As EventArgs) Handles Button5.Click
+        Using Dlg As New FolderBrowserDialog
+            Dlg.Description = "PDFの出力先フォルダを指定してください。"
+            Dlg.SelectedPath = Output_pdf_Directory
+            If Dlg.ShowDialog(Me) = DialogResult.OK Then
+                Output_pdf_Directory = Dlg.SelectedPath
+                txtOutputFolder.Text = Output_pdf_Directory
+            End If
+        End Using
     End Sub
 
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
