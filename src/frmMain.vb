@@ -104,6 +104,21 @@ Public Class frmMain
         End Using
     End Sub
 
+    ''' <summary>
+    ''' Honeydew is the colour SendTo_Check gives Button9 while the shortcut is missing.
+    ''' </summary>
+    Private Sub Button9_Click(sender As Object, e As EventArgs) Handles Button9.Click
+        SendTo_Check(If(Button9.BackColor = Color.Honeydew, 1, 2))
+    End Sub
+
+    ''' <summary>
+    ''' Registry_IE_Set returns False only when the user asks to retry.
+    ''' </summary>
+    Private Sub Button4_Click(sender As Object, e As EventArgs) Handles Button4.Click
+        Do While Not Registry_IE_Set(False)
+        Loop
+    End Sub
+
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
         frmListUpDlg.ShowDialog()
     End Sub

@@ -37,7 +37,7 @@ direct_make_Shortcut: 'ショートカットの作成・確認
                 Try
                     ' CreateShortcut opens the existing .lnk or starts a new one; it is saved only
                     ' when its target differs from the running assembly or on a direct create.
-                    Dim objShell As Object = Activator.CreateInstance(Type.GetTypeFromProgID("WScript.Shell"))
+                    Dim objShell As Object = CreateObject("WScript.Shell")
                     Dim objShortcut As Object = objShell.CreateShortcut(FilePath)
                     If objShortcut.TargetPath <> Reflection.Assembly.GetExecutingAssembly().Location OrElse direct_make_delete_Flg = 1 Then
                         '本体のPathが変わっていた・直接作成
