@@ -22,12 +22,20 @@ Public Class frmPDFConvert
         Timer1 = Nothing
 
 
+        ' Abort only asks the worker to stop (inside an image call it stops after it), so Join waits
+        ' for it before its file and images are released. An aborted worker never sets its result,
+        ' so it is marked as cancelled here; otherwise a batch run would count the last result as
+        ' this entry's success.
         If t_Convert_Image_to_PDF.IsAlive Then
             t_Convert_Image_to_PDF.Abort()
+            t_Convert_Image_to_PDF.Join()
+            Convert_Image_to_PDF_ret = -1
             PDF_File_Making_Abort_Sub(True)
         End If
         If t_Convert_ZipImage_to_PDF.IsAlive Then
             t_Convert_ZipImage_to_PDF.Abort()
+            t_Convert_ZipImage_to_PDF.Join()
+            Convert_Image_to_PDF_ret = -1
             PDF_File_Making_Abort_Sub(True)
         End If
 
@@ -42,6 +50,7 @@ Public Class frmPDFConvert
         Me.Text = Application.ProductName + " " + My.Application.Info.Version.ToString
         Me.Icon = My.Resources._2012_10_30_05_convert
         Abort_Flg = False
+        Capture_Cancel_Flg = 0
 
         'なんかSaveFileDialogが挟まっているとImageから直にPDFに出力できない
         'OpenFileDialogを先に実行する事で回避する
@@ -151,8 +160,10 @@ EndOfLoad:
     End Sub
 
     Private Sub Button1_Click(sender As System.Object, e As System.EventArgs) Handles Button1.Click
-        ' The flag is set before Close, so a cancelled run shows no error message.
+        ' The flag is set before Close, so a cancelled run shows no error message. Capture_Cancel_Flg
+        ' stops the worker and a batch run of frmListUpDlg.
         Abort_Flg = True
+        Capture_Cancel_Flg = 1
         Me.Close()
     End Sub
 

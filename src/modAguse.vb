@@ -148,7 +148,7 @@ Module modAguse
                         End Using
 
                         '--切り分けた画像を単色判定して保存--
-                        If chkBlankOut_Flg = 1 AndAlso Not IsUniformImageFast(Trim_image) Then
+                        If chkBlankOut_Flg = 0 OrElse Not IsUniformImageFast(Trim_image) Then
                             ' A copy is added, so the list holds its own bitmap separate from
                             ' Trim_image.
                             Convert_Image_List.Add(New Bitmap(Trim_image))

@@ -86,10 +86,11 @@ Module modImagePdf_Convert
                                 ' to 1500 high is added whole.
                                 If tmp_bmp.Height <= ((tmp_bmp.Width * Image_chop_To_A4_Rate_num) / 100) Then
                                     Convert_Image_List.Add(tmp_pass)
+                                    tmp_bmp.Dispose()
                                 Else
+                                    ' Image_chop_To_A4_Rate keeps tmp_bmp in the list or disposes it.
                                     Image_chop_To_A4_Rate(tmp_bmp)
                                 End If
-                                tmp_bmp.Dispose()
                             End If
                         Catch ex As Exception
                         End Try

@@ -18,7 +18,7 @@ Public MustInherit Class TestBase
     Protected InputBox_Answer As String = ""
     ''' <summary>Answers by caption; a message box not named here is closed, which is never Yes.</summary>
     Protected ReadOnly Answers As New Dictionary(Of String, DialogResult)
-    ''' <summary>Called on each tick with every other open form.</summary>
+    ''' <summary>Called after each tick with every other open form, so what it opens can be answered.</summary>
     Protected On_Form As Action(Of Form) = Sub(f)
                                            End Sub
 
@@ -78,7 +78,7 @@ Public MustInherit Class TestBase
                 DirectCast(f, frmInputBox).TextBox1.Text = InputBox_Answer
                 DirectCast(f, frmInputBox).btnOK.PerformClick()
             ElseIf f.Visible Then
-                On_Form(f)
+                f.BeginInvoke(On_Form, f)
             End If
         Next
     End Sub
