@@ -1,3 +1,6 @@
+Imports Microsoft.Web.WebView2.Core
+Imports Microsoft.Web.WebView2.WinForms
+
 Public Class frmMain
 
     ''' <summary>
@@ -10,6 +13,11 @@ Public Class frmMain
     ''' controls raise meanwhile do not write half-filled values into the settings.
     ''' </summary>
     Private Setting_Load_Flg As Boolean = True
+
+    ''' <summary>
+    ''' The browser that captures web pages, made at the first capture.
+    ''' </summary>
+    Private WithEvents WebView21 As WebView2
 
     Private Sub frmMain_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Me.Text = Application.ProductName + " " + My.Application.Info.Version.ToString
@@ -40,9 +48,18 @@ Public Class frmMain
         Setting_Load_Flg = False
 
         Webp_dll_x64_flg = Environment.Is64BitProcess
+        If Delete_Chashe_Flg = 1 Then
+            Try
+                IO.Directory.Delete(Cashe_Path, True)
+            Catch ex As Exception
+            End Try
+        End If
         SendTo_Check(0)
 
-        If CommandLine_Files.Length > 0 Then
+        ' An internet shortcut goes the web way; other files are converted as images or a zip.
+        If CommandLine_Files.Length > 0 AndAlso IO.Path.GetExtension(CommandLine_Files(0)).ToLower = ".url" Then
+            Web_Page_To_PDF(Get_InternetShortcut_URL(CommandLine_Files(0)))
+        ElseIf CommandLine_Files.Length > 0 Then
             Convert_Image_FilePath_List = CommandLine_Files
             Output_pdf_Path = FilePath_Combine(IO.Path.GetFileNameWithoutExtension(CommandLine_Files(0)) & ".pdf")
             frmPDFConvert_NoMsg_Flg = False
@@ -117,6 +134,76 @@ Public Class frmMain
     Private Sub Button4_Click(sender As Object, e As EventArgs) Handles Button4.Click
         Do While Not Registry_IE_Set(False)
         Loop
+    End Sub
+
+    Private Sub Button3_Click(sender As Object, e As EventArgs) Handles Button3.Click
+        Dim URL As String = InputBox_Show("PDFにするWebページのURLを入力してください。", "Webページ→PDF", "https://")
+        ' Cancel leaves the answer empty.
+        If URL = "" Then Exit Sub
+        Web_Page_To_PDF(URL)
+    End Sub
+
+    ''' <summary>
+    ''' Checks the URL, then opens it in the browser at the capture width; NavigationCompleted
+    ''' captures the page and makes the PDF.
+    ''' </summary>
+    Private Async Sub Web_Page_To_PDF(ByVal URL As String)
+        If Not URL_String_Check(URL) Then
+            MessageBox.Show("URLが正しくありません。" & vbCrLf_str & URL, "URLエラー", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            Exit Sub
+        End If
+        clipping_Page_URL = URL
+        Dim Status As Integer = GetStatusCode()
+        If Status <> 200 Then
+            MessageBox.Show("ページを取得できませんでした。" & vbCrLf_str & URL & vbCrLf_str & "番号：" & Status.ToString, "接続エラー", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            Exit Sub
+        End If
+
+        Capture_Cancel_Flg = 0
+        If WebView21 Is Nothing Then
+            ' Behind the other controls: the browser may be taller than the window.
+            WebView21 = New WebView2
+            Me.Controls.Add(WebView21)
+            WebView21.SendToBack()
+            Await WebView21.EnsureCoreWebView2Async(Await CoreWebView2Environment.CreateAsync(Nothing, Cashe_Path))
+        End If
+        Dim Browser_Width As Integer = Defalt_Browser_Width
+        If MinCapture_SizeFlg <> 0 AndAlso Browser_Width < MinCapture_Width Then Browser_Width = MinCapture_Width
+        If Browser_Width > MaxCapture_Width Then Browser_Width = MaxCapture_Width
+        WebView21.Size = New Size(Browser_Width, MinCapture_Height)
+        WebView21.CoreWebView2.Navigate(URL)
+    End Sub
+
+    Private Async Sub WebView21_NavigationCompleted(sender As Object, e As CoreWebView2NavigationCompletedEventArgs) Handles WebView21.NavigationCompleted
+        If Not e.IsSuccess Then
+            MessageBox.Show("ページを読み込めませんでした。" & vbCrLf_str & clipping_Page_URL & vbCrLf_str & "番号：" & e.HttpStatusCode.ToString, "読み込みエラー", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            Exit Sub
+        End If
+
+        Dim Page_Height As Integer = CInt(Val(Await WebView21.ExecuteScriptAsync("document.documentElement.scrollHeight")))
+        If MinCapture_SizeFlg <> 0 AndAlso Page_Height < MinCapture_Height Then Page_Height = MinCapture_Height
+        If MaxCapture_HSizeFlg <> 0 AndAlso Page_Height > MaxCapture_Height Then Page_Height = MaxCapture_Height
+        WebView21.Height = Page_Height
+
+        ' A bitmap needs its stream for as long as it is used, so the PDF is made inside Using.
+        Using Page_Stream As New IO.MemoryStream
+            Await WebView21.CoreWebView2.CapturePreviewAsync(CoreWebView2CapturePreviewImageFormat.Png, Page_Stream)
+            Output_pdf_Path = FilePath_Combine(New Uri(clipping_Page_URL).Host & ".pdf")
+            Image_To_Pdf_Convert_For_Web(New Bitmap(Page_Stream))
+        End Using
+
+        ' The same result message as frmPDFConvert gives.
+        If Convert_Image_to_PDF_ret > 0 Then
+            If MessageBox.Show(Me, Convert_Image_to_PDF_ret.ToString + "個の画像を、変換しました。" + vbCrLf_str + "出来たファイルを、開きますか？" + vbCrLf_str + Output_pdf_Path, "処理完了", MessageBoxButtons.YesNo, MessageBoxIcon.Information) = DialogResult.Yes Then
+                Try
+                    Process.Start(New ProcessStartInfo(Output_pdf_Path) With {.UseShellExecute = True})
+                Catch ex As Exception
+                    MessageBox.Show("ファイルを開けませんでした。" & vbCrLf & ex.Message, "ファイルエラー", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                End Try
+            End If
+        Else
+            MessageBox.Show("処理に不具合があります。" + vbCrLf_str + "番号：" + Convert_Image_to_PDF_ret.ToString, "不具合があります", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End If
     End Sub
 
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click

@@ -161,10 +161,11 @@ EndOfLoad:
 
     Private Sub Button1_Click(sender As System.Object, e As System.EventArgs) Handles Button1.Click
         ' The flag is set before Close, so a cancelled run shows no error message. Capture_Cancel_Flg
-        ' stops the worker and a batch run of frmListUpDlg.
+        ' is set after it, once FormClosing has stopped the worker and offered to delete its file,
+        ' and stops a batch run of frmListUpDlg.
         Abort_Flg = True
-        Capture_Cancel_Flg = 1
         Me.Close()
+        Capture_Cancel_Flg = 1
     End Sub
 
 End Class

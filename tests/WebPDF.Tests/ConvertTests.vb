@@ -50,38 +50,40 @@ End Class
 Public Class OverwriteTests
     Inherits TestBase
 
-    Private Function Convert(ByVal times As Integer) As String()
+    <Fact>
+    Public Sub Numbered_Mode_Writes_Name_0()
+        Output_Overwrite_Save_Flg = 2
         Dim jpg As String = Make_Image("page.jpg", 40, 30)
         Run_UI(Sub()
-                   For i As Integer = 1 To times
+                   For i As Integer = 1 To 2
                        Convert_Image_FilePath_List = {jpg}
                        Output_pdf_Path = FilePath_Combine("page.pdf")
                        Forms.frmPDFConvert.ShowDialog()
                    Next
                End Sub)
-        Return IO.Directory.GetFiles(Out_Dir).Select(Function(f) IO.Path.GetFileName(f)).OrderBy(Function(f) f).ToArray
+        Assert.Equal({"page.pdf", "page[0].pdf"}, IO.Directory.GetFiles(Out_Dir).Select(Function(f) IO.Path.GetFileName(f)).OrderBy(Function(f) f))
+    End Sub
+
+    ''' <summary>
+    ''' In a conversion the question comes from the worker thread; here the rule is asked directly.
+    ''' </summary>
+    Private Function Path_For_Existing(ByVal flag As Byte) As String
+        Output_Overwrite_Save_Flg = flag
+        Output_pdf_Path = IO.Path.Combine(Out_Dir, "page.pdf")
+        IO.File.WriteAllText(Output_pdf_Path, "")
+        Run_UI(Sub() Output_pdf_Path_Overwrite_Check())
+        Return IO.Path.GetFileName(Output_pdf_Path)
     End Function
 
     <Fact>
-    Public Sub Numbered_Mode_Writes_Name_0()
-        Output_Overwrite_Save_Flg = 2
-        Assert.Equal({"page.pdf", "page[0].pdf"}, Convert(2))
-    End Sub
-
-    <Fact>
-    Public Sub Overwrite_Mode_Keeps_One_File()
-        Output_Overwrite_Save_Flg = 1
-        Assert.Equal({"page.pdf"}, Convert(2))
+    Public Sub Overwrite_Mode_And_Ask_Mode_Keep_Or_Number_The_Name()
+        Assert.Equal("page.pdf", Path_For_Existing(1))
         Assert.Empty(Answered)
-    End Sub
-
-    <Fact>
-    Public Sub Ask_Mode_Overwrites_On_Yes_And_Numbers_On_No()
-        Output_Overwrite_Save_Flg = 0
         Answers("上書きの確認") = DialogResult.Yes
-        Assert.Equal({"page.pdf"}, Convert(2))
+        Assert.Equal("page.pdf", Path_For_Existing(0))
         Answers("上書きの確認") = DialogResult.No
-        Assert.Equal({"page.pdf", "page[0].pdf"}, Convert(1))
+        Assert.Equal("page[0].pdf", Path_For_Existing(0))
+        Assert.Equal(2, Answered.Count)
     End Sub
 End Class
 

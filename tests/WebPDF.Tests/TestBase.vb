@@ -18,7 +18,7 @@ Public MustInherit Class TestBase
     Protected InputBox_Answer As String = ""
     ''' <summary>Answers by caption; a message box not named here is closed, which is never Yes.</summary>
     Protected ReadOnly Answers As New Dictionary(Of String, DialogResult)
-    ''' <summary>Called after each tick with every other open form, so what it opens can be answered.</summary>
+    ''' <summary>Called with every other open form, after the tick, so what it opens can be answered.</summary>
     Protected On_Form As Action(Of Form) = Sub(f)
                                            End Sub
 
@@ -28,6 +28,14 @@ Public MustInherit Class TestBase
             Return Webページや画像をPDFに変換するソフト.My.MyProject.Forms
         End Get
     End Property
+
+    ''' <summary>
+    ''' Mono's X input method crashes in XFilterEvent when several threads pump messages, as the
+    ''' conversion worker does; it is read when WinForms starts.
+    ''' </summary>
+    Shared Sub New()
+        Environment.SetEnvironmentVariable("MONO_WINFORMS_XIM_STYLE", "disabled")
+    End Sub
 
     Protected Sub New()
         Directory.CreateDirectory(Out_Dir)
@@ -42,7 +50,7 @@ Public MustInherit Class TestBase
         PDF_Folder_List_Count_Str = ""
     End Sub
 
-    Public Sub Dispose() Implements IDisposable.Dispose
+    Public Overridable Sub Dispose() Implements IDisposable.Dispose
         Directory.Delete(Work_Dir, True)
     End Sub
 
@@ -69,18 +77,35 @@ Public MustInherit Class TestBase
         If err IsNot Nothing Then Throw New Exception(err.Message, err)
     End Sub
 
+    ''' <summary>
+    ''' A form is answered on its own thread: the overwrite question, for one, comes from the
+    ''' conversion worker.
+    ''' </summary>
     Private Sub Answer_Open_Forms()
-        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
-            If f.GetType.Name.Contains("MessageBox") AndAlso f.Visible Then
-                Answered.Add(f.Text)
-                If Answers.ContainsKey(f.Text) Then f.DialogResult = Answers(f.Text) Else f.Close()
-            ElseIf TypeOf f Is frmInputBox AndAlso f.Visible Then
-                DirectCast(f, frmInputBox).TextBox1.Text = InputBox_Answer
-                DirectCast(f, frmInputBox).btnOK.PerformClick()
-            ElseIf f.Visible Then
-                f.BeginInvoke(On_Form, f)
-            End If
+        Dim open As List(Of Form)
+        Try
+            open = Application.OpenForms.Cast(Of Form).Where(Function(f) f.Visible).ToList
+        Catch ex As InvalidOperationException
+            Return ' another thread opened or closed a form meanwhile
+        End Try
+        For Each f As Form In open
+            f.BeginInvoke(New Action(Sub() Answer(f)))
         Next
+    End Sub
+
+    Private Sub Answer(ByVal f As Form)
+        If Not f.Visible Then Return
+        If f.GetType.Name.Contains("MessageBox") Then
+            SyncLock Answered
+                Answered.Add(f.Text)
+            End SyncLock
+            If Answers.ContainsKey(f.Text) Then f.DialogResult = Answers(f.Text) Else f.Close()
+        ElseIf TypeOf f Is frmInputBox Then
+            DirectCast(f, frmInputBox).TextBox1.Text = InputBox_Answer
+            DirectCast(f, frmInputBox).btnOK.PerformClick()
+        Else
+            On_Form(f)
+        End If
     End Sub
 
     ''' <summary>Pumps messages until the condition holds or the seconds run out.</summary>
@@ -102,7 +127,7 @@ Public MustInherit Class TestBase
                 g.FillEllipse(Brushes.SteelBlue, 0, 0, width, height)
             End Using
             Select Case Path.GetExtension(name).ToLower
-                Case ".webp" : Webp_Convert_Encode(bmp, file)
+                Case ".webp" : IO.File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data", "sample.webp"), file) ' 80 x 30
                 Case ".png" : bmp.Save(file, Imaging.ImageFormat.Png)
                 Case ".gif" : bmp.Save(file, Imaging.ImageFormat.Gif)
                 Case ".bmp" : bmp.Save(file, Imaging.ImageFormat.Bmp)
