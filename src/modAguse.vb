@@ -130,15 +130,16 @@ Module modAguse
                 If xImage.Height <= Image_Max_Height_Size Then
                     Convert_Image_List.Add(xImage)
                 Else
-                    ' The loop runs Height \ page + 1 times. For example, a 3000 px tall image
-                    ' with 1448 px pages gives 3000 \ 1448 = 2, so pieces 0 to 2.
-                    For i As Integer = 0 To xImage.Height \ Image_Max_Height_Size
+                    ' The loop runs (Height - 1) \ page + 1 times, once for each page begun. For
+                    ' example, a 3000 px tall image with 1448 px pages gives 2999 \ 1448 = 2, so
+                    ' pieces 0 to 2, and a 2896 px tall one gives pieces 0 and 1.
+                    For i As Integer = 0 To (xImage.Height - 1) \ Image_Max_Height_Size
                         '--階層からJPEG作成--
                         Convert_Image_to_PDF_State_str = "JPEG画像をPDFページに、" + Environment.NewLine _
-                                + "分割中。" + i.ToString + "/" + (xImage.Height \ Image_Max_Height_Size).ToString
+                                + "分割中。" + i.ToString + "/" + ((xImage.Height - 1) \ Image_Max_Height_Size).ToString
                         '-------------------
 
-                        Dim Image_range As New Rectangle(1, i * Image_Max_Height_Size + 1, xImage.Width, If((i + 1) * Image_Max_Height_Size < xImage.Height, (i + 1) * Image_Max_Height_Size, xImage.Height))
+                        Dim Image_range As New Rectangle(0, i * Image_Max_Height_Size, xImage.Width, If((i + 1) * Image_Max_Height_Size < xImage.Height, (i + 1) * Image_Max_Height_Size, xImage.Height))
                         Dim Trim_image As New Bitmap(Image_range.Width - Image_range.X, Image_range.Height - Image_range.Y)
 
                         Using g As Graphics = Graphics.FromImage(Trim_image)
@@ -153,6 +154,7 @@ Module modAguse
                             ' Trim_image.
                             Convert_Image_List.Add(New Bitmap(Trim_image))
                         End If
+                        Trim_image.Dispose()
 
                         '処理キャンセル時=======
                         If Capture_Cancel_Flg Then xImage.Dispose() : Return 9
@@ -199,7 +201,7 @@ Module modAguse
 
         ' ビットマップロック      
         Dim Rect As New Rectangle(0, 0, bmp.Width, bmp.Height)
-        Dim bmpData As BitmapData = bmp.LockBits(Rect, ImageLockMode.ReadOnly, bmp.PixelFormat)
+        Dim bmpData As BitmapData = bmp32.LockBits(Rect, ImageLockMode.ReadOnly, bmp32.PixelFormat)
 
         Try
             ' ピクセルデータを取得
@@ -230,18 +232,16 @@ Module modAguse
                     If Math.Abs(b - baseB) > tolerance OrElse
                    Math.Abs(g - baseG) > tolerance OrElse
                    Math.Abs(r - baseR) > tolerance Then
-                        If shouldDispose Then bmp32.Dispose()
                         Return False
                     End If
                 Next
             Next
 
             ' 一致
-            If shouldDispose Then bmp32.Dispose()
             Return True
         Finally
             ' ビットマップロック解除
-            bmp.UnlockBits(bmpData)
+            bmp32.UnlockBits(bmpData)
             If shouldDispose Then bmp32.Dispose()
         End Try
     End Function

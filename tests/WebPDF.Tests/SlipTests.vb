@@ -38,6 +38,12 @@ Public Class SlipTests
     End Sub
 
     <Fact>
+    Public Sub A4_Split_Cuts_A_Height_Of_Whole_Pages_Into_Whole_Pages()
+        Image_chop_To_A4_Rate_Flg = 1
+        Assert.Equal({New SizeF(157.5, 222.75), New SizeF(157.5, 222.75)}, Convert({Make_Image("a.png", 210, 594)})) ' pages of 297
+    End Sub
+
+    <Fact>
     Public Sub Cancelling_The_First_Conversion_Ends_The_Batch_And_The_Next_Start_Clears_It()
         Dim folders As New List(Of String)
         For Each name As String In {"a", "b", "c"}
