@@ -211,9 +211,9 @@ Module modImagePdf_Convert
             If TypeOf Convert_Image_List.Item(i) Is String Then
                 If File.Exists(Convert_Image_List.Item(i)) Then
                     If Path.GetExtension(Convert_Image_List.Item(i)).ToLowerInvariant = ".webp" Then
-                        tmp_bmp = New Bitmap(Webp_Convert_Decode(Convert_Image_List.Item(i), Nothing))
+                        tmp_bmp = Webp_Convert_Decode(Convert_Image_List.Item(i), Nothing)
                     Else
-                        tmp_bmp = New Bitmap(LoadImageWithOrientation(Convert_Image_List.Item(i), Nothing))
+                        tmp_bmp = LoadImageWithOrientation(Convert_Image_List.Item(i), Nothing)
                     End If
                 End If
             ElseIf TypeOf Convert_Image_List.Item(i) Is Image Then
@@ -243,9 +243,9 @@ Module modImagePdf_Convert
                                         ' would read nothing without this reset.
                                         memoryStream.Position = 0 ' ストリームの位置をリセット
                                         If Path.GetExtension(entry.FullName).ToLowerInvariant = ".webp" Then
-                                            tmp_bmp = New Bitmap(Webp_Convert_Decode(Nothing, memoryStream))
+                                            tmp_bmp = Webp_Convert_Decode(Nothing, memoryStream)
                                         Else
-                                            tmp_bmp = New Bitmap(LoadImageWithOrientation(Nothing, memoryStream))
+                                            tmp_bmp = LoadImageWithOrientation(Nothing, memoryStream)
                                         End If
 
                                     End Using
@@ -291,6 +291,7 @@ Module modImagePdf_Convert
                             ' 高品質のリサイズを実行
                             g.DrawImage(tmp_bmp, 0, 0, resizedBitmap.Width, resizedBitmap.Height)
                             g.Dispose()
+                            tmp_bmp.Dispose()
                             tmp_bmp = DirectCast(resizedBitmap.Clone, Image)
                             resizedBitmap.Dispose()
                         End Using
@@ -385,8 +386,8 @@ Cannot_Read_Image:
 
                 ary_pdf_file.AddRange(pdf_3rd_obj_Start)
 
-                pdf_obj = pdf_3rd_obj_MediaBoxSize.Replace("WW", CSng(tmp_bmp.Width * 0.75).ToString)
-                pdf_obj = pdf_obj.Replace("HH", CSng(tmp_bmp.Height * 0.75).ToString)
+                pdf_obj = pdf_3rd_obj_MediaBoxSize.Replace("WW", CSng(tmp_bmp.Width * 0.75).ToString(Globalization.CultureInfo.InvariantCulture))
+                pdf_obj = pdf_obj.Replace("HH", CSng(tmp_bmp.Height * 0.75).ToString(Globalization.CultureInfo.InvariantCulture))
                 ary_pdf_file.AddRange(Encoding.ASCII.GetBytes(pdf_obj))
                 ary_pdf_file.AddRange(pdf_3rd_obj_Resources)
                 pdf_obj = pdf_3rd_obj_XObject.Replace("XX", (i_page + 1).ToString)
@@ -421,8 +422,8 @@ Cannot_Read_Image:
                 ary_pdf_byte_head.Add(fs.Length + ary_pdf_file.Count)
                 pdf_obj = pdf_obj_Name.Replace("CC", (i_page + 2).ToString)
                 ary_pdf_file.AddRange(Encoding.ASCII.GetBytes(pdf_obj))
-                pdf_obj = pdf_5th_obj_ShowSize.Replace("WW", CSng(tmp_bmp.Width * 0.75).ToString)
-                pdf_obj = pdf_obj.Replace("HH", CSng(tmp_bmp.Height * 0.75).ToString)
+                pdf_obj = pdf_5th_obj_ShowSize.Replace("WW", CSng(tmp_bmp.Width * 0.75).ToString(Globalization.CultureInfo.InvariantCulture))
+                pdf_obj = pdf_obj.Replace("HH", CSng(tmp_bmp.Height * 0.75).ToString(Globalization.CultureInfo.InvariantCulture))
                 ary = Encoding.ASCII.GetBytes(pdf_obj)
 
                 ' The content stream is ASCII, so its byte count is its character count.

@@ -42,6 +42,7 @@ Module modWebP
             ' Quality is fixed at 80. The result is the encoded byte count, 0 on failure, and the
             ' buffer is allocated by libwebp, so only WebPFree may release it.
             Dim size As Integer = WebPEncodeBGRA(bmpData.Scan0, source.Width, source.Height, bmpData.Stride, 80.0F, outptr)
+            source.UnlockBits(bmpData)
             Dim data As Byte() = New Byte(size - 1) {}
             Marshal.Copy(outptr, data, 0, size)
             System.IO.File.WriteAllBytes(Output_FileName, data)
@@ -92,8 +93,14 @@ Module modWebP
                 Dim bufferSize As Integer = tmpData.Stride * Output_Height
                 Dim unmanagedBuffer As IntPtr = Marshal.AllocHGlobal(bufferSize)
                 ' Decoding uses the bitmap's own stride so the rows line up when copied into
-                ' Scan0.
-                unmanagedBuffer = WebPDecodeBGRInto(addr, CType(cbBuffer, Integer), unmanagedBuffer, bufferSize, tmpData.Stride)
+                ' Scan0. A body that does not decode gives Nothing, as a bad header does.
+                If WebPDecodeBGRInto(addr, CType(cbBuffer, Integer), unmanagedBuffer, bufferSize, tmpData.Stride) = IntPtr.Zero Then
+                    tmp_img.UnlockBits(tmpData)
+                    tmp_img.Dispose()
+                    gch.Free()
+                    Marshal.FreeHGlobal(unmanagedBuffer)
+                    Return Nothing
+                End If
                 Dim bufferData((bufferSize) - 1) As Byte
                 Marshal.Copy(unmanagedBuffer, bufferData, 0, bufferSize)
 
@@ -103,6 +110,7 @@ Module modWebP
                 Marshal.FreeHGlobal(unmanagedBuffer)
                 Return tmp_img
             End If
+            gch.Free()
         End If
         Return Nothing
     End Function
@@ -110,11 +118,16 @@ Module modWebP
     Public Function LoadImageWithOrientation(ByVal Input_FileName As String, ByVal st As System.IO.Stream) As Bitmap
         If st Is Nothing AndAlso Input_FileName Is Nothing Then Return Nothing
         Dim orgimg As System.Drawing.Image
-        If Input_FileName Is Nothing Then
-            orgimg = System.Drawing.Image.FromStream(st)
-        Else
-            orgimg = System.Drawing.Image.FromFile(Input_FileName)
-        End If
+        Try
+            If Input_FileName Is Nothing Then
+                orgimg = System.Drawing.Image.FromStream(st)
+            Else
+                orgimg = System.Drawing.Image.FromFile(Input_FileName)
+            End If
+        Catch ex As Exception
+            ' An image that does not load gives Nothing, as Webp_Convert_Decode does.
+            Return Nothing
+        End Try
 
         ' 0x112 is the EXIF Orientation tag.
         Dim PropertyTagOrientation As Integer = &H112
@@ -140,7 +153,10 @@ Module modWebP
                     orgimg.RotateFlip(RotateFlipType.Rotate270FlipNone)
             End Select
         End If
-        Return New Bitmap(orgimg)
+        ' The copy is returned, so the original (and its file) is released here.
+        Dim bmp As New Bitmap(orgimg)
+        orgimg.Dispose()
+        Return bmp
     End Function
 
 End Module
