@@ -297,6 +297,8 @@ ErrLabel:
                 If (IO.File.Exists(Now_Path) And IO.Path.GetExtension(Now_Path).ToLower = ".zip") OrElse
                    (Not IO.File.Exists(Now_Path) And IO.Directory.Exists(Now_Path)) Then
                     Label6.Text = ListBox1.SelectedItem.ToString
+                Else
+                    Label6.Text = ""
                 End If
 
             End If
@@ -544,6 +546,7 @@ ErrLabel:
         Label1.Text = "■■■リスト出力中...■■■"
 
         'リストの保存---------------------------------------------------------------
+        Dim List_Saved_Flg As Boolean = True
         Try
 
             ' The old file is deleted first, so an empty list leaves no file and the next load
@@ -575,7 +578,11 @@ ErrLabel:
             End If
 
         Catch ex As Exception
-
+            List_Saved_Flg = False
+            MessageBox.Show("リストの保存に失敗しました。" & Environment.NewLine & ex.Message,
+                            "保存失敗",
+                            MessageBoxButtons.OK,
+                            MessageBoxIcon.Error)
         End Try
         '------------------------------------------------------------------------
 
@@ -584,10 +591,12 @@ ErrLabel:
         Label1.Text = Label1_text
 
         If Not sender.Equals(Button3) Then
-            MessageBox.Show("リストの内容を保存しました。",
-                            "保存終了",
-                            MessageBoxButtons.OK,
-                            MessageBoxIcon.Information)
+            If List_Saved_Flg Then
+                MessageBox.Show("リストの内容を保存しました。",
+                                "保存終了",
+                                MessageBoxButtons.OK,
+                                MessageBoxIcon.Information)
+            End If
             Exit Sub
         End If
 
@@ -707,6 +716,9 @@ ErrLabel:
                     ReDim Convert_Image_FilePath_List(0)
                     Convert_Image_FilePath_List(0) = Now_Path
 
+                Else
+                    ' An entry that is gone since it was listed is left in the list as failed.
+                    Continue For
                 End If
 
                 ' The PDF is named from the entry's last path part with the extension stripped.

@@ -8,14 +8,36 @@ Public Class ConvertTests
     Public Sub Images_Of_Every_Kind_Give_One_Page_Each()
         Dim files() As String = {Make_Image("a.jpg", 40, 30), Make_Image("b.png", 50, 30), Make_Image("c.gif", 60, 30),
                                  Make_Image("d.bmp", 70, 30), Make_Image("e.webp", 80, 30)}
+        ' The conversion thread takes this culture, whose decimal separator is a comma.
+        Globalization.CultureInfo.DefaultThreadCurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Run_UI(Sub()
+                       Convert_Image_FilePath_List = files
+                       Output_pdf_Path = FilePath_Combine("a.pdf")
+                       Forms.frmPDFConvert.ShowDialog()
+                   End Sub)
+        Finally
+            Globalization.CultureInfo.DefaultThreadCurrentCulture = Nothing
+        End Try
+        Assert.Equal(5, Convert_Image_to_PDF_ret)
+        Dim pages = Pdf_Pages(Path.Combine(Out_Dir, "a.pdf"))
+        Assert.Equal({30, 37.5, 45, 52.5, 60}, pages.Select(Function(p) CDbl(p.Width)))
+    End Sub
+
+    <Fact>
+    Public Sub An_Unreadable_Image_Gets_The_Placeholder_Page()
+        Dim bad As String = Path.Combine(Work_Dir, "bad.jpg")
+        File.WriteAllBytes(bad, {&HFF, &HD8, 1, 2, 3})
+        Dim cut As String = Make_Image("cut.webp", 80, 30)
+        File.WriteAllBytes(cut, File.ReadAllBytes(cut).Take(100).ToArray) ' its header is whole
+        Dim files() As String = {Make_Image("a.jpg", 40, 30), bad, cut}
         Run_UI(Sub()
                    Convert_Image_FilePath_List = files
                    Output_pdf_Path = FilePath_Combine("a.pdf")
                    Forms.frmPDFConvert.ShowDialog()
                End Sub)
-        Assert.Equal(5, Convert_Image_to_PDF_ret)
-        Dim pages = Pdf_Pages(Path.Combine(Out_Dir, "a.pdf"))
-        Assert.Equal({30, 37.5, 45, 52.5, 60}, pages.Select(Function(p) CDbl(p.Width)))
+        Assert.Equal(3, Convert_Image_to_PDF_ret)
+        Assert.Equal({30.0F, 48, 48}, Pdf_Pages(Path.Combine(Out_Dir, "a.pdf")).Select(Function(p) p.Width))
     End Sub
 
     <Fact>
@@ -108,8 +130,19 @@ Public Class BatchListTests
                    Forms.frmListUpDlg.Close()
                End Sub)
         Assert.Equal({folder, zip}, loaded)
-        Assert.Equal(folder & "$$$" & zip & "$$$" & IO.Path.Combine(Work_Dir, "gone") & "$$$",
-                     IO.File.ReadAllText(IO.Path.Combine(modINI関係.App_Path, "PDFConvert_DirList.txt")))
+        Dim list_file As String = IO.Path.Combine(modINI関係.App_Path, "PDFConvert_DirList.txt")
+        Assert.Equal(folder & "$$$" & zip & "$$$" & IO.Path.Combine(Work_Dir, "gone") & "$$$", IO.File.ReadAllText(list_file))
+        Assert.Equal("保存終了", Answered.Last)
+
+        IO.File.Delete(list_file)
+        IO.Directory.CreateDirectory(list_file) ' the list can't be written there
+        Run_UI(Sub()
+                   Forms.frmListUpDlg.Show()
+                   Forms.frmListUpDlg.ListBox1.Items.Add(folder)
+                   Forms.frmListUpDlg.Button9.PerformClick()
+                   Forms.frmListUpDlg.Close()
+               End Sub)
+        Assert.Equal("保存失敗", Answered.Last)
     End Sub
 
     <Fact>
@@ -118,18 +151,23 @@ Public Class BatchListTests
         Make_Image("b.png", 40, 30, trip)
         Dim party As String = IO.Path.GetDirectoryName(Make_Image("c.jpg", 40, 30, IO.Path.Combine(Work_Dir, "party")))
         Dim empty As String = IO.Directory.CreateDirectory(IO.Path.Combine(Work_Dir, "empty")).FullName
+        Dim gone As String = IO.Path.Combine(Work_Dir, "gone") ' a folder gone since it was listed
         Answers("開始の確認") = DialogResult.Yes
+        On_Form = Sub(f)
+                      If TypeOf f IsNot frmListUpDlg AndAlso TypeOf f IsNot frmPDFConvert Then f.Close() ' a file dialog
+                  End Sub
         Dim left As New List(Of String)
         Run_UI(Sub()
                    With Forms.frmListUpDlg
                        .Show()
-                       .ListBox1.Items.AddRange({trip, empty, party})
+                       .ListBox1.Items.AddRange({trip, gone, empty, party})
                        .Button3.PerformClick()
                        left.AddRange(.ListBox1.Items.Cast(Of String))
                        .Close()
                    End With
                End Sub)
-        Assert.Equal({empty}, left)
+        Assert.Equal({gone, empty}, left)
+        Assert.False(IO.File.Exists(IO.Path.Combine(Out_Dir, "gone.pdf")))
         Assert.Equal(2, Pdf_Pages(IO.Path.Combine(Out_Dir, "trip.pdf")).Count)
         Assert.Single(Pdf_Pages(IO.Path.Combine(Out_Dir, "party.pdf")))
         Assert.Equal("処理終了", Answered.Last)
