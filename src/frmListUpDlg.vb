@@ -169,7 +169,7 @@ Partial Public Class frmListUpDlg
         ListBox1.Enabled = True
         MenuStrip1.Enabled = True
 
-        Label5.Text = Label13_default_text
+        Label5.Text = Label5_default_text
         btnFolder_search_Stop_Flg.Visible = False
         btnFolder_search_Stop_Flg.Enabled = True
 
@@ -190,7 +190,7 @@ ErrLabel:
 
     End Sub
 
-    Private Const Label13_default_text As String = "■この窓へ、フォルダ、または、zipファイルのD＆Dも、可能です。"
+    Private Const Label5_default_text As String = "■この窓へ、フォルダ、または、zipファイルのD＆Dも、可能です。"
 
     Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Try
@@ -205,7 +205,7 @@ ErrLabel:
         Label1.Text = "複数処理対象リスト"
         Label4.Text = "●ここでのリストの並びは、PDFへと処理する順番となります。"
 
-        Label5.Text = Label13_default_text
+        Label5.Text = Label5_default_text
 
         Label6.Text = ""
 
@@ -215,9 +215,9 @@ ErrLabel:
         ListBox1.Items.Clear()
 
         'リスト読込
-        If IO.File.Exists(txt_FileName2) Then
+        If IO.File.Exists(txt_FileName) Then
 
-            Using st As New IO.StreamReader(txt_FileName2, System.Text.Encoding.UTF8)
+            Using st As New IO.StreamReader(txt_FileName, System.Text.Encoding.UTF8)
 
                 ' Each saved entry ends with "$$$". It is turned into "*", which Windows paths
                 ' cannot contain, and then split on. For example, "C:\a$$$D:\b.zip$$$" gives
@@ -254,7 +254,7 @@ ErrLabel:
             Dim Hwnd = ListBox1.Handle
             Dim AllStyle As Integer = NativeMethods.GetWindowLong(Hwnd, NativeMethods.GWL_EXSTYLE)
 
-            AllStyle = (AllStyle Or &H2000 Or &H1000)
+            AllStyle = (AllStyle Or NativeMethods.WS_EX_RTLREADING Or NativeMethods.WS_EX_RIGHT)
             NativeMethods.SetWindowLong(Hwnd, NativeMethods.GWL_EXSTYLE, AllStyle)
         Catch ex As Exception
 
@@ -310,17 +310,16 @@ ErrLabel:
     End Sub
 
     ''' <summary>
-    ''' Wired to Button1, the zip picker. Button2 is handled by Button2_Click_1.
+    ''' Button1 is the zip picker.
     ''' </summary>
-    Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button1.Click
+    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
 
-        Using Folder_OpenFileDialog1 = New OpenFileDialog
+        Using Zip_OpenFileDialog = New OpenFileDialog
 
-            With Folder_OpenFileDialog1
+            With Zip_OpenFileDialog
                 .Filter = "zipファイル|*.zip"
                 .Multiselect = True
-                ' 1 is DialogResult.OK.
-                If .ShowDialog = 1 Then
+                If .ShowDialog = DialogResult.OK Then
                     Try
                         ' Picked files are added without a duplicate check.
                         ListBox1.Items.AddRange(.FileNames)
@@ -377,7 +376,7 @@ ErrLabel:
     End Sub
 
     Private Const item_stop_str As String = "$$$"
-    Private txt_FileName2 As String = IO.Path.Combine(App_Path, "PDFConvert_DirList.txt")
+    Private txt_FileName As String = IO.Path.Combine(App_Path, "PDFConvert_DirList.txt")
 
     Private Sub Button5_Click(sender As Object, e As EventArgs) Handles Button5.Click, キャンセルToolStripMenuItem.Click
         Me.Close()
@@ -424,7 +423,7 @@ ErrLabel:
     Private Last_Input_Path As String = ""
     Private process_Doing_Flg As Boolean = False
 
-    Private Sub Button2_Click_1(sender As Object, e As EventArgs) Handles Button2.Click
+    Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
 
         Using FolderBrowserDialog_F As New FolderBrowserDialog
             With FolderBrowserDialog_F
@@ -436,7 +435,7 @@ ErrLabel:
 
                 .ShowNewFolderButton = False
 
-                If .ShowDialog(Me) = 1 Then
+                If .ShowDialog(Me) = DialogResult.OK Then
 
                     ListBox1.Items.Add(.SelectedPath)
                     Last_Input_Path = .SelectedPath
@@ -501,7 +500,7 @@ ErrLabel:
     ''' Only Button3 asks for confirmation and goes on to convert. The menu item and Button9 only
     ''' save and report.
     ''' </summary>
-    Private Sub Button3_Click_1(sender As Object, e As EventArgs) Handles ＯＫToolStripMenuItem.Click,
+    Private Sub Button3_Click(sender As Object, e As EventArgs) Handles ＯＫToolStripMenuItem.Click,
                                                                           Button3.Click,
                                                                           Button9.Click
         If sender.Equals(Button3) Then
@@ -551,9 +550,9 @@ ErrLabel:
 
             ' The old file is deleted first, so an empty list leaves no file and the next load
             ' starts empty.
-            If IO.File.Exists(txt_FileName2) Then
+            If IO.File.Exists(txt_FileName) Then
                 Try
-                    IO.File.Delete(txt_FileName2)
+                    IO.File.Delete(txt_FileName)
                 Catch ex As Exception
 
                 End Try
@@ -562,7 +561,7 @@ ErrLabel:
 
             If ListBox1.Items.Count > 0 Then
 
-                Using sw As New IO.StreamWriter(txt_FileName2, False, System.Text.Encoding.UTF8)
+                Using sw As New IO.StreamWriter(txt_FileName, False, System.Text.Encoding.UTF8)
 
                     For iii = 0 To ListBox1.Items.Count - 1
                         ' Every entry gets the terminator, including the last. The reader above
@@ -625,17 +624,14 @@ ErrLabel:
         Item_List.AddRange(ListBox1.Items.OfType(Of String).ToArray)
         ListBox1.Items.Clear()
 
-        Dim sw As Boolean = True
-
-        ' sw is True, so each "sw = sender.Equals(...)" is just that Equals result. Sort uses the
-        ' default string comparer for the current culture.
-        If sw = sender.Equals(昇順ToolStripMenuItem) OrElse sw = sender.Equals(降順ToolStripMenuItem) Then
+        ' Sort uses the default string comparer for the current culture.
+        If sender.Equals(昇順ToolStripMenuItem) OrElse sender.Equals(降順ToolStripMenuItem) Then
             Item_List.Sort()
 
             If sender.Equals(降順ToolStripMenuItem) Then
                 Item_List.Reverse()
             End If
-        ElseIf sw = sender.Equals(乱順ToolStripMenuItem) Then
+        ElseIf sender.Equals(乱順ToolStripMenuItem) Then
             RandomOrder(Item_List)
         End If
 
@@ -667,7 +663,7 @@ ErrLabel:
 
     Private Sub リスト内容の変更を保存ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles リスト内容の変更を保存ToolStripMenuItem.Click
         ' Button9 is passed as the sender so this takes the save-only path.
-        Button3_Click_1(Button9, Nothing)
+        Button3_Click(Button9, Nothing)
 
     End Sub
 
