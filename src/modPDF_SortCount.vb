@@ -10,15 +10,15 @@ Module mod並べ替え関係
     ''' entry, because the length grouping reads index 0.
     ''' </summary>
     Public Sub copy_fileObject_Sort_Sub()
-        ' Parallel arrays indexed by original position. copy_fileObject_Count starts as 0, 1, 2…
+        ' Parallel arrays indexed by original position. copy_fileObject_Index starts as 0, 1, 2…
         ' and each sort permutes it, so it ends up as the original indexes in their new order.
-        Dim copy_fileObject_Count(modZipImagePdf_Convert.copy_fileObject.Count - 1) As Integer
+        Dim copy_fileObject_Index(modZipImagePdf_Convert.copy_fileObject.Count - 1) As Integer
         Dim copy_fileObject_Name(modZipImagePdf_Convert.copy_fileObject.Count - 1) As String
         Dim copy_fileObject_Length(modZipImagePdf_Convert.copy_fileObject.Count - 1) As Integer
         Dim copy_fileObject_LastWriteTime(modZipImagePdf_Convert.copy_fileObject.Count - 1) As Date
 
         For I As Integer = 0 To copy_fileObject_Length.Length - 1
-            copy_fileObject_Count(I) = I
+            copy_fileObject_Index(I) = I
             With modZipImagePdf_Convert.copy_fileObject.Item(I)
                 copy_fileObject_Name(I) = .FullName
                 copy_fileObject_Length(I) = copy_fileObject_Name(I).Length
@@ -30,28 +30,28 @@ Module mod並べ替え関係
                 ' Lengths and indexes move together. Example: "b.jpg", "aa.jpg" and "a.jpg" have
                 ' lengths 5, 6 and 5; grouping by length and then sorting each group by name gives
                 ' a.jpg, b.jpg, aa.jpg.
-                System.Array.Sort(copy_fileObject_Length, copy_fileObject_Count)
+                System.Array.Sort(copy_fileObject_Length, copy_fileObject_Index)
 
                 Dim Work_ary_filename As New List(Of String)
                 Dim Work_ary_index As New List(Of Integer)
                 Dim Work_ary_ret As New List(Of Integer)
 
-                Dim Pre_Index As Integer = copy_fileObject_Length(0)
-                For I As Integer = 0 To copy_fileObject_Count.Length - 1
+                Dim Pre_Length As Integer = copy_fileObject_Length(0)
+                For I As Integer = 0 To copy_fileObject_Index.Length - 1
                     ' A change in length closes the current group; the last group is flushed after
                     ' the loop.
-                    If copy_fileObject_Length(I) <> Pre_Index Then
+                    If copy_fileObject_Length(I) <> Pre_Length Then
                         Work_ary_ret.AddRange(Sorted_String_Array_Make(Work_ary_filename, Work_ary_index))
                         Work_ary_index.Clear()
                         Work_ary_filename.Clear()
-                        Pre_Index = copy_fileObject_Length(I)
+                        Pre_Length = copy_fileObject_Length(I)
                     End If
-                    Work_ary_index.Add(copy_fileObject_Count(I))
-                    Work_ary_filename.Add(copy_fileObject_Name(copy_fileObject_Count(I)))
+                    Work_ary_index.Add(copy_fileObject_Index(I))
+                    Work_ary_filename.Add(copy_fileObject_Name(copy_fileObject_Index(I)))
 
                 Next I
                 Work_ary_ret.AddRange(Sorted_String_Array_Make(Work_ary_filename, Work_ary_index))
-                copy_fileObject_Count = Work_ary_ret.ToArray
+                copy_fileObject_Index = Work_ary_ret.ToArray
                 Work_ary_index.Clear()
                 Work_ary_filename.Clear()
                 Work_ary_ret.Clear()
@@ -64,12 +64,12 @@ Module mod並べ替え関係
                 ' Zip entries carry one timestamp, so flags 4, 5 and 6 all sort by last write time
                 ' here. Array.Sort is not stable, so entries with equal times may come out in any
                 ' order.
-                System.Array.Sort(copy_fileObject_LastWriteTime, copy_fileObject_Count)
+                System.Array.Sort(copy_fileObject_LastWriteTime, copy_fileObject_Index)
             Case Else
 
-                System.Array.Sort(copy_fileObject_Name, copy_fileObject_Count)
+                System.Array.Sort(copy_fileObject_Name, copy_fileObject_Index)
                 If Output_Sort_Flg = 2 Then
-                    Array.Reverse(copy_fileObject_Count)
+                    Array.Reverse(copy_fileObject_Index)
 
                 End If
         End Select
@@ -77,8 +77,8 @@ Module mod並べ替え関係
         ' Rebuilds from the permuted indexes, then refills the same list object instead of
         ' replacing it.
         Dim work_zip_List As New List(Of ZipArchiveEntry)
-        For I As Integer = 0 To copy_fileObject_Count.Length - 1
-            work_zip_List.Add(modZipImagePdf_Convert.copy_fileObject.Item(copy_fileObject_Count(I)))
+        For I As Integer = 0 To copy_fileObject_Index.Length - 1
+            work_zip_List.Add(modZipImagePdf_Convert.copy_fileObject.Item(copy_fileObject_Index(I)))
         Next I
 
         modZipImagePdf_Convert.copy_fileObject.Clear()
@@ -123,36 +123,36 @@ Module mod並べ替え関係
                         ArrayList.Adapter(tmp_list).Reverse()
                     End If
                 Case 3
-                    Dim ary_index() As Integer = New Integer(tmp_list.Count - 1) {}
+                    Dim ary_length() As Integer = New Integer(tmp_list.Count - 1) {}
                     Dim ary_filename() As String = New String(tmp_list.Count - 1) {}
-                    For I As Integer = 0 To ary_index.Length - 1
-                        ary_index(I) = tmp_list(I).ToString.Length
-                        ary_filename(I) = tmp_list(I).ToString
+                    For I As Integer = 0 To ary_length.Length - 1
+                        ary_length(I) = tmp_list(I).Length
+                        ary_filename(I) = tmp_list(I)
                     Next I
-                    System.Array.Sort(ary_index, ary_filename)
+                    System.Array.Sort(ary_length, ary_filename)
                     tmp_list.Clear()
 
                     ' Paths are compared by full length, folder included.
                     Dim length As Integer = ary_filename(0).Length
                     ' The ListBox only serves as a sortable list for each length group and is
                     ' never shown; it is disposed after the last group.
-                    Dim MakeSortedLL As New ListBox
+                    Dim Length_Group_ListBox As New ListBox
 
                     For Each str As String In ary_filename
                         If str.Length <> length Then
-                            ArrayList.Adapter(MakeSortedLL.Items).Sort()
-                            tmp_list.AddRange(MakeSortedLL.Items.OfType(Of String).ToArray)
-                            MakeSortedLL.Items.Clear()
+                            ArrayList.Adapter(Length_Group_ListBox.Items).Sort()
+                            tmp_list.AddRange(Length_Group_ListBox.Items.OfType(Of String).ToArray)
+                            Length_Group_ListBox.Items.Clear()
                             length = str.Length
                         End If
-                        MakeSortedLL.Items.Add(str)
+                        Length_Group_ListBox.Items.Add(str)
 
                     Next
 
-                    ArrayList.Adapter(MakeSortedLL.Items).Sort()
-                    tmp_list.AddRange(MakeSortedLL.Items.OfType(Of String).ToArray)
+                    ArrayList.Adapter(Length_Group_ListBox.Items).Sort()
+                    tmp_list.AddRange(Length_Group_ListBox.Items.OfType(Of String).ToArray)
 
-                    MakeSortedLL.Dispose()
+                    Length_Group_ListBox.Dispose()
 
                 Case 4, 5, 6
                     Dim ary_time() As Date = New Date(tmp_list.Count - 1) {}
@@ -160,16 +160,16 @@ Module mod並べ替え関係
                     For I As Integer = 0 To ary_time.Length - 1
 
                         If Output_Sort_Flg = 4 Then
-                            ary_time(I) = IO.File.GetCreationTime(tmp_list(I).ToString)
+                            ary_time(I) = IO.File.GetCreationTime(tmp_list(I))
 
                         ElseIf Output_Sort_Flg = 5 Then
-                            ary_time(I) = IO.File.GetLastWriteTime(tmp_list(I).ToString)
+                            ary_time(I) = IO.File.GetLastWriteTime(tmp_list(I))
 
                         Else
-                            ary_time(I) = IO.File.GetLastAccessTime(tmp_list(I).ToString)
+                            ary_time(I) = IO.File.GetLastAccessTime(tmp_list(I))
                         End If
 
-                        ary_filename(I) = tmp_list(I).ToString
+                        ary_filename(I) = tmp_list(I)
                     Next I
                     System.Array.Sort(ary_time, ary_filename)
                     tmp_list.Clear()
