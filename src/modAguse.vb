@@ -120,32 +120,30 @@ Module modAguse
     Public Function Image_chop_To_A4_Rate(ByVal Moto_Image As Image) As Byte
         If Not Moto_Image Is Nothing Then
             Try
-                Dim xImage As Image = Moto_Image
-
                 ' The page height follows A4 (297/210) and overwrites the shared setting. For
                 ' example, width 1024 gives 1024*297/210 = 1448.2, stored as 1448.
-                Image_Max_Height_Size = xImage.Width * 297 / 210
+                Image_Max_Height_Size = Moto_Image.Width * 297 / 210
 
                 ' An image no taller than one page is added whole and is not disposed here.
-                If xImage.Height <= Image_Max_Height_Size Then
-                    Convert_Image_List.Add(xImage)
+                If Moto_Image.Height <= Image_Max_Height_Size Then
+                    Convert_Image_List.Add(Moto_Image)
                 Else
                     ' The loop runs (Height - 1) \ page + 1 times, once for each page begun. For
                     ' example, a 3000 px tall image with 1448 px pages gives 2999 \ 1448 = 2, so
                     ' pieces 0 to 2, and a 2896 px tall one gives pieces 0 and 1.
-                    For i As Integer = 0 To (xImage.Height - 1) \ Image_Max_Height_Size
+                    For i As Integer = 0 To (Moto_Image.Height - 1) \ Image_Max_Height_Size
                         '--階層からJPEG作成--
                         Convert_Image_to_PDF_State_str = "JPEG画像をPDFページに、" + Environment.NewLine _
-                                + "分割中。" + i.ToString + "/" + ((xImage.Height - 1) \ Image_Max_Height_Size).ToString
+                                + "分割中。" + i.ToString + "/" + ((Moto_Image.Height - 1) \ Image_Max_Height_Size).ToString
                         '-------------------
 
-                        Dim Image_range As New Rectangle(0, i * Image_Max_Height_Size, xImage.Width, If((i + 1) * Image_Max_Height_Size < xImage.Height, (i + 1) * Image_Max_Height_Size, xImage.Height))
+                        Dim Image_range As New Rectangle(0, i * Image_Max_Height_Size, Moto_Image.Width, If((i + 1) * Image_Max_Height_Size < Moto_Image.Height, (i + 1) * Image_Max_Height_Size, Moto_Image.Height))
                         Dim Trim_image As New Bitmap(Image_range.Width - Image_range.X, Image_range.Height - Image_range.Y)
 
                         Using g As Graphics = Graphics.FromImage(Trim_image)
                             Dim cloneRect As New Rectangle(0, 0, Image_range.Width, Image_range.Height)
                             '画像（Piece)の、指定範囲をＢ.jpegに書き込み
-                            g.DrawImage(xImage, cloneRect, Image_range, GraphicsUnit.Pixel)
+                            g.DrawImage(Moto_Image, cloneRect, Image_range, GraphicsUnit.Pixel)
                         End Using
 
                         '--切り分けた画像を単色判定して保存--
@@ -157,13 +155,13 @@ Module modAguse
                         Trim_image.Dispose()
 
                         '処理キャンセル時=======
-                        If Capture_Cancel_Flg Then xImage.Dispose() : Return 9
+                        If Capture_Cancel_Flg Then Moto_Image.Dispose() : Return 9
                         '=======================
                         '--------------------
                     Next
                     ' The source is disposed after splitting, so callers must not use it after a
                     ' tall image has been cut.
-                    xImage.Dispose()
+                    Moto_Image.Dispose()
                 End If
             Catch ex As Exception
                 Return 9
@@ -295,7 +293,6 @@ Module modAguse
     End Function
 
     Public Function Registry_IE_Set(ByVal admini_Flg As Boolean) As Boolean
-        Dim Return_Flg As Boolean = False
         Try
             Dim Exe_Name As String = Application.ExecutablePath
             Exe_Name = IO.Path.GetFileName(Exe_Name)
@@ -336,8 +333,7 @@ Module modAguse
                 Return True 'メインメソッドTrueで次に進む
             End If
         Catch ex As Exception
-            ' Return_Flg is still False here, so the result equals admini_Flg.
-            Return Return_Flg Or admini_Flg '初回は動く　それ以降は手動
+            Return admini_Flg '初回は動く　それ以降は手動
         End Try
     End Function
 End Module

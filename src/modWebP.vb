@@ -76,10 +76,9 @@ Module modWebP
             ' through addr.
             Dim gch As GCHandle = GCHandle.Alloc(fileBytes, GCHandleType.Pinned)
             Dim addr As IntPtr = gch.AddrOfPinnedObject()
-            Dim cbBuffer As UInt32 = CType(fileBytes.Length, UInt32)
             Dim Output_Width As Integer
             Dim Output_Height As Integer
-            Dim ret As Integer = WebPGetInfo(addr, CType(cbBuffer, Integer), Output_Width, Output_Height)
+            Dim ret As Integer = WebPGetInfo(addr, fileBytes.Length, Output_Width, Output_Height)
             ' WebPGetInfo returns 1 only for a valid WebP header and then fills in the width and
             ' height.
             If ret = 1 Then
@@ -94,14 +93,14 @@ Module modWebP
                 Dim unmanagedBuffer As IntPtr = Marshal.AllocHGlobal(bufferSize)
                 ' Decoding uses the bitmap's own stride so the rows line up when copied into
                 ' Scan0. A body that does not decode gives Nothing, as a bad header does.
-                If WebPDecodeBGRInto(addr, CType(cbBuffer, Integer), unmanagedBuffer, bufferSize, tmpData.Stride) = IntPtr.Zero Then
+                If WebPDecodeBGRInto(addr, fileBytes.Length, unmanagedBuffer, bufferSize, tmpData.Stride) = IntPtr.Zero Then
                     tmp_img.UnlockBits(tmpData)
                     tmp_img.Dispose()
                     gch.Free()
                     Marshal.FreeHGlobal(unmanagedBuffer)
                     Return Nothing
                 End If
-                Dim bufferData((bufferSize) - 1) As Byte
+                Dim bufferData(bufferSize - 1) As Byte
                 Marshal.Copy(unmanagedBuffer, bufferData, 0, bufferSize)
 
                 Marshal.Copy(bufferData, 0, tmpData.Scan0, bufferSize)

@@ -22,10 +22,9 @@ Module modZipImagePdf_Convert
 
                 Using archive As ZipArchive = New ZipArchive(sourceStream, ZipArchiveMode.Read)
                     For Each entry As ZipArchiveEntry In archive.Entries
-                        Dim extension As String = entry.FullName
                         ' The extension is lower-cased before the lookup, so ".JPG" and ".jpg" are
                         ' treated alike; entries without a listed extension are skipped.
-                        If supportedExtensions.Contains(Path.GetExtension(extension.ToString()).ToLower()) Then
+                        If supportedExtensions.Contains(Path.GetExtension(entry.FullName).ToLower()) Then
                             copy_fileObject.Add(entry)
                         End If
 
